@@ -97,11 +97,6 @@ Public Class TSAConfig
             End If
         End If
 
-        ' Runs even when no file was found, so the setting can become "" here. The check below
-        ' then has nothing to restore.
-        My.Settings.LastPFXPath = LastPFXPath
-        My.Settings.Save()
-
         ' Setting Checked to True raises CheckedChanged, which writes 1 back and disables Button1.
         ' False matches the designer default, so no event fires and Button1 stays enabled.
         If UseCertfromStore = "0" Then
