@@ -35,6 +35,7 @@ Public Class TSAConfig
 
         Dim PFXFilename As String = ""
         Dim tmpval As String = ""
+        Dim TSAKey As RegistryKey = Nothing
 
         StartingUP = True
         TextBox1.Text = ""
@@ -82,9 +83,13 @@ Public Class TSAConfig
 
         ' OpenSubKey returns Nothing for a missing key, so GetValue fails and Resume Next skips
         ' the assignment. UseCertfromStore then stays "" and TextBox1 stays empty. The writable
-        ' open on the next line fails the same way without write access.
-        UseCertfromStore = Registry.LocalMachine.OpenSubKey("Software\Selravio\TSA", False).GetValue("UseCertfromStore")
-        TextBox1.Text = Registry.LocalMachine.OpenSubKey("Software\Selravio\TSA", True).GetValue("PFX_Path")
+        ' open below fails the same way without write access. Each key is closed after its read.
+        TSAKey = Registry.LocalMachine.OpenSubKey("Software\Selravio\TSA", False)
+        UseCertfromStore = TSAKey.GetValue("UseCertfromStore")
+        TSAKey.Close()
+        TSAKey = Registry.LocalMachine.OpenSubKey("Software\Selravio\TSA", True)
+        TextBox1.Text = TSAKey.GetValue("PFX_Path")
+        TSAKey.Close()
 
         If TextBox1.Text <> "" Then
             If System.IO.File.Exists(TextBox1.Text) Then
@@ -225,7 +230,7 @@ Public Class TSAConfig
         PFXFile = OpenFileDialog1.FileName
 
         ' A cancelled dialog or a path that no longer exists leaves PFXFile as "". The else branch
-        ' below then writes UseCertfromStore as 1 without changing tsa1.
+        ' below then writes UseCertfromStore as 1 and checks tsa1 to match.
         If PFXFile <> "" Then
             If System.IO.File.Exists(PFXFile) Then
                 PFXFilename = Split(PFXFile, "\")(UBound(Split(PFXFile, "\")))
@@ -252,6 +257,7 @@ Public Class TSAConfig
             RegistryValueHKLM_and_HKCU("Software\Selravio\TSA", "PFX_Serial") = certserial
         Else
             RegistryValueHKLM_and_HKCU("Software\Selravio\TSA", "UseCertfromStore") = 1
+            tsa1.Checked = True
         End If
 
         Err.Clear()
@@ -313,8 +319,8 @@ Public Class TSAConfig
 
     ''' <summary>
     ''' An emptied box is refilled at once from the same INSTALLDIR chain used at load. Forward
-    ''' slashes become backslashes, and RootPath is always written, even as "" when the chain finds
-    ''' nothing.
+    ''' slashes become backslashes, and RootPath is always written trimmed, even as "" when the chain
+    ''' finds nothing.
     ''' </summary>
     Private Sub root_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         On Error Resume Next
@@ -334,9 +340,9 @@ Public Class TSAConfig
                 End If
             End If
 
-            root.Text = Trim(Replace(root.Text, "/", "\"))
+            root.Text = Replace(root.Text, "/", "\")
 
-            RegistryValueHKLM_and_HKCU("Software\Selravio\WebServer", "RootPath") = root.Text
+            RegistryValueHKLM_and_HKCU("Software\Selravio\WebServer", "RootPath") = Trim(root.Text)
             LockChanged = False
         End If
         Err.Clear()
@@ -351,7 +357,7 @@ Public Class TSAConfig
     ''' <summary>
     ''' Whitespace-only text is reset to "/" outside the guard. The nested event from that reset
     ''' converts it to "\", so the box and registry end as "\". Otherwise forward slashes become
-    ''' backslashes before saving, so "/app/x" is stored as "\app\x".
+    ''' backslashes and the trimmed text is saved, so "/app/x" is stored as "\app\x".
     ''' </summary>
     Private Sub virtual_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         On Error Resume Next
@@ -363,8 +369,8 @@ Public Class TSAConfig
 
         If LockChanged = False And Trim(Replace(virtual.Text, "/", "\")) <> "" Then
             LockChanged = True
-            virtual.Text = Trim(Replace(virtual.Text, "/", "\"))
-            RegistryValueHKLM_and_HKCU("Software\Selravio\WebServer", "VirtualPath") = virtual.Text
+            virtual.Text = Replace(virtual.Text, "/", "\")
+            RegistryValueHKLM_and_HKCU("Software\Selravio\WebServer", "VirtualPath") = Trim(virtual.Text)
             LockChanged = False
         End If
         Err.Clear()

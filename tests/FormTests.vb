@@ -124,13 +124,11 @@ Public Class FormTests
         Assert.False(Form.Button1.Enabled)
     End Sub
 
-    <Fact>
-    Public Sub Job4_ChooseAndUsePfx()
-        Dim pfx As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "tsa.pfx")
-        SetValue(Registry.LocalMachine, "TSA", "UseCertfromStore", 0)
-        SetValue(Registry.LocalMachine, "TSA", "PFX_Password", "secret")
-        ShowForm()
-        ' The file dialog is answered as a user would: the file name typed in, then Open.
+    ''' <summary>
+    ''' Clicks "Choose and use PFX" and answers the file dialog as a user would: the file name typed
+    ''' in, then the button.
+    ''' </summary>
+    Private Sub ChoosePfx(ByVal fileName As String, ByVal answer As String)
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick,
             Sub()
@@ -138,10 +136,10 @@ Public Class FormTests
                     If dialog.Text = "Open" Then
                         timer.Stop()
                         For Each control As Control In dialog.Controls
-                            If TypeOf control Is ComboBox AndAlso control.Text = "*.pfx" Then control.Text = pfx
+                            If TypeOf control Is ComboBox AndAlso control.Text = "*.pfx" Then control.Text = fileName
                         Next
                         For Each control As Control In dialog.Controls
-                            If TypeOf control Is Button AndAlso control.Text = "Open" Then CType(control, Button).PerformClick()
+                            If TypeOf control Is Button AndAlso control.Text = answer Then CType(control, Button).PerformClick()
                         Next
                         Exit For
                     End If
@@ -150,6 +148,20 @@ Public Class FormTests
         timer.Start()
         Form.Button1.PerformClick()
         timer.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Job4_ChooseAndUsePfx()
+        Dim pfx As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "tsa.pfx")
+        SetValue(Registry.LocalMachine, "TSA", "UseCertfromStore", 0)
+        SetValue(Registry.LocalMachine, "TSA", "PFX_Password", "secret")
+        ShowForm()
+        ' A cancelled dialog turns store lookup on, in the box as in the registry.
+        ChoosePfx(pfx, "Cancel")
+        Assert.Equal(1, Stored("TSA", "UseCertfromStore"))
+        Assert.True(Form.tsa1.Checked)
+        Form.tsa1.Checked = False
+        ChoosePfx(pfx, "Open")
         Assert.Equal(pfx, Stored("TSA", "PFX_Path"))
         Assert.Equal("1234ABCD", Stored("TSA", "PFX_Serial"))
         Assert.Equal("", Stored("TSA", "PFX_Checksum"))
@@ -175,6 +187,10 @@ Public Class FormTests
         ShowForm()
         Form.root.Text = "D:/site"
         Assert.Equal("D:\site", Stored("WebServer", "RootPath"))
+        ' Typed a key at a time, a space is kept.
+        Form.root.Text = "D:\My "
+        Form.root.Text &= "Site"
+        Assert.Equal("D:\My Site", Stored("WebServer", "RootPath"))
         Form.root.Text = ""
         Assert.Equal("C:\App\web", Form.root.Text)
         Assert.Equal("C:\App\web", Stored("WebServer", "RootPath"))
@@ -185,6 +201,9 @@ Public Class FormTests
         ShowForm()
         Form.virtual.Text = "/app/x"
         Assert.Equal("\app\x", Stored("WebServer", "VirtualPath"))
+        Form.virtual.Text = "\my "
+        Form.virtual.Text &= "app"
+        Assert.Equal("\my app", Stored("WebServer", "VirtualPath"))
     End Sub
 
     <Fact>
