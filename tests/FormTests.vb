@@ -70,7 +70,7 @@ Public Class FormTests
     End Function
 
     <Fact>
-    Public Sub Job1_StartWritesMissingDefaultsAndShowsLicenceCount()
+    Public Sub Start_WritesMissingDefaultsAndShowsLicenceCount()
         SetValue(Registry.LocalMachine, "TSA", "INSTALLDIR", "C:\App")
         ShowForm()
         Assert.Equal(8081, Stored("WebServer", "Port"))
@@ -100,7 +100,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job2_CaptionsInTheUserLanguage()
+    Public Sub Captions_AreInTheUserLanguage()
         Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
         Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("de-DE")
         Try
@@ -114,7 +114,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job3_StoreBoxStoresChoiceAndTogglesPfxButton()
+    Public Sub StoreBox_StoresChoiceAndTogglesPfxButton()
         ShowForm()
         Form.tsa1.Checked = False
         Assert.Equal(0, Stored("TSA", "UseCertfromStore"))
@@ -151,7 +151,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job4_ChooseAndUsePfx()
+    Public Sub ChooseAndUsePfx_StoresPfxOrTurnsStoreLookupOnWhenCancelled()
         Dim pfx As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "tsa.pfx")
         SetValue(Registry.LocalMachine, "TSA", "UseCertfromStore", 0)
         SetValue(Registry.LocalMachine, "TSA", "PFX_Password", "secret")
@@ -172,7 +172,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job5_PortIsNormalisedAndStored()
+    Public Sub Port_IsNormalisedAndStored()
         ShowForm()
         Form.port.Text = " 0443"
         Assert.Equal(443, Stored("WebServer", "Port"))
@@ -182,7 +182,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job6_PhysicalFolderStoredWithBackslashesAndRefilledWhenEmptied()
+    Public Sub PhysicalFolder_StoredWithBackslashesAndRefilledWhenEmptied()
         SetValue(Registry.LocalMachine, "TSA", "INSTALLDIR", "C:\App")
         ShowForm()
         Form.root.Text = "D:/site"
@@ -197,7 +197,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job7_VirtualFolderIsStored()
+    Public Sub VirtualFolder_IsStored()
         ShowForm()
         Form.virtual.Text = "/app/x"
         Assert.Equal("\app\x", Stored("WebServer", "VirtualPath"))
@@ -207,7 +207,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job8_LocalhostOnlyIsStored()
+    Public Sub LocalhostOnly_IsStored()
         ShowForm()
         Form.localhostonly.Checked = True
         Assert.Equal(1, Stored("WebServer", "LocalHostOnly"))
@@ -216,7 +216,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job9_SetDefaults()
+    Public Sub SetDefaults_StoresDefaultWebServerSettings()
         SetValue(Registry.LocalMachine, "TSA", "INSTALLDIR", "C:\App")
         ShowForm()
         Form.port.Text = "9000"
@@ -230,7 +230,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job10_RestartServiceStopsThenStarts()
+    Public Sub RestartService_StopsThenStarts()
         Dim calls As String = RecordNetCalls()
         ShowForm()
         Form.TabControl1.SelectedTab = Form.TabPage2
@@ -239,7 +239,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job11_SaveLicenseHandsOnCleanedKeyAndIsRefused()
+    Public Sub SaveLicense_HandsOnCleanedKeyAndIsRefused()
         Dim calls As String = RecordNetCalls()
         ShowForm()
         Form.TabControl1.SelectedTab = Form.TabPage3
@@ -253,7 +253,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Job12_TestTsaServerOpensServerTest()
+    Public Sub TestTsaServer_OpensServerTest()
         ShowForm()
         Form.TabControl1.SelectedTab = Form.TabPage3
         Assert.Contains("show_TSAConfig(True)", Output(Sub() Form.Button5.PerformClick()))
